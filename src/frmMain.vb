@@ -47,18 +47,17 @@ Public Class frmMain
 
         Dim dbpath As String = My.Computer.FileSystem.SpecialDirectories.AllUsersApplicationData
         ' AllUsersApplicationData includes a version folder. Cutting the path just after
-        ' "zenleVik\" keeps the database in the same folder across versions.
-        Dim ix1 As Integer = dbpath.IndexOf("zenleVik\")
-        Dim dbroot As String = dbpath.Substring(0, ix1 + "zenleVik\".Length)
+        ' "zenleVik" and the directory separator keeps the database in the same folder across
+        ' versions.
+        Dim ix1 As Integer = dbpath.IndexOf("zenleVik" & IO.Path.DirectorySeparatorChar)
+        Dim dbroot As String = dbpath.Substring(0, ix1 + ("zenleVik" & IO.Path.DirectorySeparatorChar).Length)
         Dim dbfolder As String
         If My.Settings.DbFolder.Length < 2 Then
             dbfolder = dbroot
             My.Settings.DbFolder = dbroot
             My.Settings.Save()
         Else
-            dbfolder = dbroot
-            My.Settings.DbFolder = dbroot
-            My.Settings.Save()
+            dbfolder = My.Settings.DbFolder
         End If
         Dim dbfn As String
         If My.Settings.DbFilename.Length < 1 Then
@@ -288,6 +287,7 @@ Public Class frmMain
             Where = 0
             tenDebug("Packet:" & s)
             Dim p As UdpRecord = BuildUdpRecord(s)
+            If p.RecordTime.ToOADate = 0 Then Exit Sub
             Where = 5
 
             '-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-
@@ -646,7 +646,7 @@ Public Class frmMain
     End Sub
 
     Private Sub btnNewVersion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNewVersion.Click
-        Dim CurVer As String = GetCurrentVersion("tenScriptAid4")(1)
+        Dim CurVer As String = GetCurrentVersion("zenleVik")(1)
         Dim target As Uri = Nothing
         ' Only http and https addresses are handed to Process.Start, which would otherwise open
         ' whatever the string names.

@@ -84,8 +84,8 @@ Public Class tenPacketReceive
                 AsynOp.Post(AddressOf ErrorCallback, ErrorMessage)
 
                 RemoteEP = New IPEndPoint(IPAddress.Any, _UdpPort)
-                ' Packets are received on port 3741 of _LocalIP.
-                LocalEP = New IPEndPoint(_LocalIP, 3741)
+                ' Packets are received on port _UdpPort of _LocalIP.
+                LocalEP = New IPEndPoint(_LocalIP, _UdpPort)
                 aUdpClient = New UdpClient
                 ' ReuseAddress must be set before Bind. It lets the reconnect loop bind the same
                 ' address again even if it is still in use.

@@ -1,0 +1,3 @@
+Public Class frmErrorOccurred
+
+End Class
