@@ -57,8 +57,8 @@ Friend Class Harness
     End Sub
 
     ''' <summary>
-    ''' A packet as the server sends it: channels FirstChannel to LastChannel, each with the given
-    ''' watts over Seconds, accumulated from Start. Polar values are a tenth of the watts.
+    ''' A packet as the server sends it: channels FirstChannel to LastChannel, channel c drawing
+    ''' Watts times c, over AccumSecs and over Seconds. Polar values are a tenth of those.
     ''' </summary>
     Friend Shared Function Packet(ByVal Sequence As Integer, ByVal Time As DateTime, ByVal AccumSecs As Integer, ByVal Seconds As Integer,
                                   ByVal FirstChannel As Integer, ByVal LastChannel As Integer, ByVal Watts As Double) As String
