@@ -27,8 +27,11 @@ Public Class evnoRenDB
         Dim cmd As SQLiteCommand
         conn.Open()
         cmd = New SQLiteCommand("DELETE FROM HourlyData", conn)
-        cmd.ExecuteNonQuery()
-        conn.Close()
+        Try
+            cmd.ExecuteNonQuery()
+        Finally
+            conn.Close()
+        End Try
     End Sub
 
 
@@ -48,10 +51,10 @@ Public Class evnoRenDB
                 Dim retval As Integer
 
                 sb.Append("INSERT OR REPLACE INTO HourlyData VALUES (")
-                sb = sb.Append(Record(0).ToString())
+                sb = sb.Append(Convert.ToString(Record(0), Globalization.CultureInfo.InvariantCulture))
 
                 For collect = 1 To 1995
-                    sb = sb.Append("," + Record(collect).ToString)
+                    sb = sb.Append("," + Convert.ToString(Record(collect), Globalization.CultureInfo.InvariantCulture))
                 Next
 
                 sb = sb.Append(")")

@@ -28,8 +28,11 @@ Public Class frmOptions
     End Sub
 
     Private Sub btnSaveInterfaces_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSaveInterfaces.Click
-        ' With nothing selected, SelectedIndex is -1 and this line throws before anything is
-        ' saved.
+        ' With nothing selected, SelectedIndex is -1: nothing is saved and the form stays open.
+        If cboNetworkInterfaces.SelectedIndex < 0 Then
+            Beep()
+            Exit Sub
+        End If
         My.Settings.NetworkInterface = CType(cboNetworkInterfaces.Items.Item(cboNetworkInterfaces.SelectedIndex), String)
         My.Settings.Save()
 

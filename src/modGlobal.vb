@@ -115,15 +115,15 @@ Module modGlobal
             Next
         Else
             'good to go 
-            ReturnValue.RecordTime = DateTime.FromOADate(StringArray(0))
+            ReturnValue.RecordTime = DateTime.FromOADate(Double.Parse(StringArray(0), Globalization.CultureInfo.InvariantCulture))
             ' Channel i (0-based) sits at fields i*4+1 to i*4+4, so channel 0 is at 1-4 and
             ' channel 198 at 793-796. Fields past 796 are ignored.
             For i As Integer = 0 To 198
                 FirstLastEntry = New FirstLastEntry
-                FirstLastEntry.Time = DateTime.FromOADate(StringArray(i * 4 + 1))
-                FirstLastEntry.AccumSecs = CDbl(StringArray(i * 4 + 2))
-                FirstLastEntry.AccumWatts = CDbl(StringArray(i * 4 + 3))
-                FirstLastEntry.AccumPolar = CDbl(StringArray(i * 4 + 4))
+                FirstLastEntry.Time = DateTime.FromOADate(Double.Parse(StringArray(i * 4 + 1), Globalization.CultureInfo.InvariantCulture))
+                FirstLastEntry.AccumSecs = Double.Parse(StringArray(i * 4 + 2), Globalization.CultureInfo.InvariantCulture)
+                FirstLastEntry.AccumWatts = Double.Parse(StringArray(i * 4 + 3), Globalization.CultureInfo.InvariantCulture)
+                FirstLastEntry.AccumPolar = Double.Parse(StringArray(i * 4 + 4), Globalization.CultureInfo.InvariantCulture)
                 ReturnValue.Channels.Add(FirstLastEntry)
             Next
         End If
@@ -157,14 +157,14 @@ Module modGlobal
             Next
         Else
             'good to go 
-            ReturnValue.RecordTime = DateTime.FromOADate(StringArray(0))
+            ReturnValue.RecordTime = DateTime.FromOADate(Double.Parse(StringArray(0), Globalization.CultureInfo.InvariantCulture))
             For i As Integer = 0 To 198
                 ' FirstLastEntry is a structure, so Add stores a copy. Reusing one variable across
                 ' iterations is harmless because all four fields are rewritten each time.
-                FirstLastEntry.Time = DateTime.FromOADate(StringArray(i * 4 + 1))
-                FirstLastEntry.AccumSecs = CDbl(StringArray(i * 4 + 2))
-                FirstLastEntry.AccumWatts = CDbl(StringArray(i * 4 + 3))
-                FirstLastEntry.AccumPolar = CDbl(StringArray(i * 4 + 4))
+                FirstLastEntry.Time = DateTime.FromOADate(Double.Parse(StringArray(i * 4 + 1), Globalization.CultureInfo.InvariantCulture))
+                FirstLastEntry.AccumSecs = Double.Parse(StringArray(i * 4 + 2), Globalization.CultureInfo.InvariantCulture)
+                FirstLastEntry.AccumWatts = Double.Parse(StringArray(i * 4 + 3), Globalization.CultureInfo.InvariantCulture)
+                FirstLastEntry.AccumPolar = Double.Parse(StringArray(i * 4 + 4), Globalization.CultureInfo.InvariantCulture)
                 ReturnValue.Channels.Add(FirstLastEntry)
             Next
         End If
@@ -179,24 +179,24 @@ Module modGlobal
     ''' </summary>
     Friend Sub SavePacketFirstLast()
         Try
-            Dim SaveFirst As String = FirstPacketData.RecordTime.ToOADate & ","
-            Dim SaveLast As String = LastPacketData.RecordTime.ToOADate & ","
+            Dim SaveFirst As String = FirstPacketData.RecordTime.ToOADate.ToString(Globalization.CultureInfo.InvariantCulture) & ","
+            Dim SaveLast As String = LastPacketData.RecordTime.ToOADate.ToString(Globalization.CultureInfo.InvariantCulture) & ","
             Dim FirstEntry, LastEntry As FirstLastEntry
 
             For i As Integer = 0 To 198
                 FirstEntry = FirstPacketData.Channels(i)
                 LastEntry = LastPacketData.Channels(i)
                 SaveFirst = SaveFirst &
-                            FirstEntry.Time.ToOADate & "," &
-                            FirstEntry.AccumSecs & "," &
-                            FirstEntry.AccumWatts & " ," &
-                            FirstEntry.AccumPolar & ","
+                            FirstEntry.Time.ToOADate.ToString(Globalization.CultureInfo.InvariantCulture) & "," &
+                            FirstEntry.AccumSecs.ToString(Globalization.CultureInfo.InvariantCulture) & "," &
+                            FirstEntry.AccumWatts.ToString(Globalization.CultureInfo.InvariantCulture) & " ," &
+                            FirstEntry.AccumPolar.ToString(Globalization.CultureInfo.InvariantCulture) & ","
 
                 SaveLast = SaveLast &
-                            LastEntry.Time.ToOADate & "," &
-                            LastEntry.AccumSecs & "," &
-                            LastEntry.AccumWatts & " ," &
-                            LastEntry.AccumPolar & ","
+                            LastEntry.Time.ToOADate.ToString(Globalization.CultureInfo.InvariantCulture) & "," &
+                            LastEntry.AccumSecs.ToString(Globalization.CultureInfo.InvariantCulture) & "," &
+                            LastEntry.AccumWatts.ToString(Globalization.CultureInfo.InvariantCulture) & " ," &
+                            LastEntry.AccumPolar.ToString(Globalization.CultureInfo.InvariantCulture) & ","
             Next
             ' Drops the trailing comma so the split yields exactly 797 fields.
             SaveFirst = SaveFirst.Substring(0, SaveFirst.Length - 1)
@@ -223,8 +223,12 @@ Module modGlobal
 
         UdpRecord.Channels = New List(Of UdpChannel)
 
-        UdpRecord.FirstChannel = CInt(StringArray(3))
-        UdpRecord.LastChannel = CInt(StringArray(4))
+        ' A packet too short or with non-numeric channel fields keeps FirstChannel 0 and is
+        ' rejected below.
+        If StringArray.Length > 4 AndAlso IsNumeric(StringArray(3)) AndAlso IsNumeric(StringArray(4)) Then
+            UdpRecord.FirstChannel = CInt(StringArray(3))
+            UdpRecord.LastChannel = CInt(StringArray(4))
+        End If
 
         ' The field count must be exactly 7 plus 4 per channel, so channels 1 to 3 give (3-1)*4+11
         ' = 19 fields. Channel numbers are limited to 1..199 to fit the 199 slots of FirstLast.

@@ -153,13 +153,15 @@ Public Class tenPacketReceive
                 ' wait 6.
                 Thread.Sleep(3000)
             Catch ex As Exception
+                ErrorMessage = "UDP Listener Exception= " & ex.Message
+                AsynOp.Post(AddressOf ErrorCallback, ErrorMessage)
                 Try
                     aUdpClient.Close()
                 Catch ex2 As Exception
                     If _ShuttingDown Then
                         Exit While
                     End If
-                    ErrorMessage = "UDP Listener Exception trying to Close Conncection= " & ex.Message
+                    ErrorMessage = "UDP Listener Exception trying to Close Conncection= " & ex2.Message
                     AsynOp.Post(AddressOf ErrorCallback, ErrorMessage)
                 End Try
                 Thread.Sleep(6000)

@@ -81,6 +81,18 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub SaveInterfaceWithNothingSelectedSavesNothing()
+        Using h As New Harness
+            h.Form.OptionForm.Show()
+            h.Form.OptionForm.cboNetworkInterfaces.SelectedIndex = -1
+            h.Form.OptionForm.btnSaveInterfaces.PerformClick()
+            Assert.True(h.Form.OptionForm.Visible)
+            Assert.Equal("Any", Global.zenleVik.My.Settings.NetworkInterface)
+            h.Form.OptionForm.Dispose()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ResetQueueMaxSetsTheMaximumToZero()
         Using h As New Harness
             MaxQcount = 5

@@ -13,8 +13,13 @@ Friend Class Harness
     Friend ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
     Friend ReadOnly Port As Integer
     Friend ReadOnly Form As frmMain
+    Private ReadOnly Culture As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
 
-    Friend Sub New(Optional ByVal StopVersionCheck As Boolean = True)
+    ''' <summary>
+    ''' CultureName, when given, is the culture the form runs in until Dispose.
+    ''' </summary>
+    Friend Sub New(Optional ByVal StopVersionCheck As Boolean = True, Optional ByVal CultureName As String = Nothing)
+        If CultureName IsNot Nothing Then Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(CultureName)
         Directory.CreateDirectory(Folder)
         Using u As New UdpClient(0)
             Port = CType(u.Client.LocalEndPoint, IPEndPoint).Port
@@ -92,5 +97,6 @@ Friend Class Harness
         Form.NotifyIcon1.Visible = False
         Form.Dispose()
         Directory.Delete(Folder, True)
+        Thread.CurrentThread.CurrentCulture = Culture
     End Sub
 End Class

@@ -33,7 +33,8 @@ Public Class PacketTests
 
     <Fact>
     Public Sub HourChangeWritesOneHourlyDataRow()
-        Using h As New Harness
+        ' A comma as the decimal separator must not change the row's SQL.
+        Using h As New Harness(CultureName:="de-DE")
             For i As Integer = 0 To 3
                 h.Process(Harness.Packet(i + 1, Start.AddSeconds(30 * i), 1000 + 30 * i, 30, 1, 3, 100))
             Next
@@ -58,7 +59,8 @@ Public Class PacketTests
 
     <Fact>
     Public Sub SavedAccumulatorsComeBack()
-        Using h As New Harness
+        ' A comma as the decimal separator must not change the saved fields.
+        Using h As New Harness(CultureName:="de-DE")
             h.Process(Harness.Packet(1, Start, 1000, 30, 2, 3, 100))
             h.Process(Harness.Packet(2, Start.AddSeconds(30), 1030, 30, 3, 3, 100))
             Dim First As FirstLast = GetPacketFirst()
@@ -108,7 +110,9 @@ Public Class PacketTests
             For Each Rejected As String In {Harness.Packet(1, Start, 10, 10, 0, 2, 1),
                                              Harness.Packet(1, Start, 10, 10, 198, 200, 1),
                                              Harness.Packet(1, Start, 10, 10, 3, 2, 1),
-                                             Harness.Packet(1, Start, 10, 10, 1, 3, 1) & ",0"}
+                                             Harness.Packet(1, Start, 10, 10, 1, 3, 1) & ",0",
+                                             "0,1,12152026105900",
+                                             "0,1,12152026105900,a,1,10,10,1,1,1,1"}
                 Dim r As UdpRecord = BuildUdpRecord(Rejected)
                 Assert.Equal(0.0, r.RecordTime.ToOADate)
                 Assert.Empty(r.Channels)
