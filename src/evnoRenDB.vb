@@ -62,10 +62,10 @@ Public Class evnoRenDB
 
                 MainForm.tenDebug("Opening Connection")
                 conn.Open()
-                Dim thingy = sb.ToString
-                MainForm.tenDebug(thingy)
+                Dim sql = sb.ToString
+                MainForm.tenDebug(sql)
                 MainForm.tenDebug("Creating Command")
-                cmd = New SQLiteCommand(thingy, conn)
+                cmd = New SQLiteCommand(sql, conn)
                 cmd.CommandTimeout = 60
                 MainForm.tenDebug("executing the command")
                 retval = cmd.ExecuteNonQuery

@@ -73,7 +73,7 @@ Public Class tenPacketReceive
     Private Sub Listener()
         Dim ErrorMessage As String
         Dim ByteArray As Byte()
-        Dim thingy As String
+        Dim Packet As String
         Dim enc As System.Text.Encoding = System.Text.Encoding.ASCII
         Dim LoopCounter As Integer = 0
         Dim LocalEP As System.Net.IPEndPoint
@@ -103,8 +103,8 @@ Public Class tenPacketReceive
                         ByteArray = aUdpClient.Receive(RemoteEP)
                         ' Checked before posting so that no packet event follows ShutDown.
                         If _ShuttingDown Then Exit Sub
-                        thingy = enc.GetString(ByteArray)
-                        AsynOp.Post(AddressOf ReceivedCallback, thingy)
+                        Packet = enc.GetString(ByteArray)
+                        AsynOp.Post(AddressOf ReceivedCallback, Packet)
                         ' Only consecutive timeouts count toward a reconnect.
                         LoopCounter = 0
 
