@@ -458,7 +458,7 @@ Public Class frmMain
                 ' Elapsed seconds in the slice, using the 3-byte wrap. It is clamped to at least 1
                 ' so the divisions below never divide by zero, and a zero-length slice counts as
                 ' one second.
-                Divisor = h1(LastPacket.Channels(ix0).AccumSecs, FirstPacket.Channels(ix0).AccumSecs, 3)  ' Second Elapsed time in Slice
+                Divisor = AccumulatorDelta(LastPacket.Channels(ix0).AccumSecs, FirstPacket.Channels(ix0).AccumSecs, 3)  ' Second Elapsed time in Slice
                 If Divisor < 1.0 Then Divisor = 1.0
                 db.Record(ix1 + 6) = FirstPacket.Channels(ix0).AccumWatts    ' firstBreakAtts
                 db.Record(ix1 + 7) = LastPacket.Channels(ix0).AccumWatts     ' LastBreakAtts
@@ -466,10 +466,10 @@ Public Class frmMain
                 ' example, first 1,000,000 Ws and last 4,600,000 Ws over 3600 s gives 3,600,000 /
                 ' 3600 = 1000, times 0.001 = 1.0. It reads back the values just stored in fields 6
                 ' and 7, so those must be set first.
-                db.Record(ix1 + 4) = h1(CDbl(db.Record(ix1 + 7)), CDbl(db.Record(ix1 + 6)), 5) / Divisor * Divisor2
+                db.Record(ix1 + 4) = AccumulatorDelta(CDbl(db.Record(ix1 + 7)), CDbl(db.Record(ix1 + 6)), 5) / Divisor * Divisor2
                 db.Record(ix1 + 8) = FirstPacket.Channels(ix0).AccumPolar       ' firstBreakPws
                 db.Record(ix1 + 9) = LastPacket.Channels(ix0).AccumPolar        ' lastBreakPws
-                db.Record(ix1 + 5) = h1(CDbl(db.Record(ix1 + 9)), CDbl(db.Record(ix1 + 8)), 5) / Divisor * Divisor2
+                db.Record(ix1 + 5) = AccumulatorDelta(CDbl(db.Record(ix1 + 9)), CDbl(db.Record(ix1 + 8)), 5) / Divisor * Divisor2
             Next
             db.Record(1995) = 0
             db.InsertRow()
@@ -495,7 +495,7 @@ Public Class frmMain
     ' in the cleanup, because the form is already GC'd.  Log messages don't 
     ' belong in FormClosing.
 
-    Private Sub Form1_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub frmMain_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Detect if the user is closing the form. If so, hide it instead.
         If (e.CloseReason = CloseReason.UserClosing) Then
             e.Cancel = True  ' don't really close
@@ -619,7 +619,7 @@ Public Class frmMain
     ''' taken as a wrap past the 3-, 4- or 5-byte maximum. For example, Bytes=3, Prev=16777200,
     ''' Current=10 gives (16777215-16777200)+10 = 25. Any other Bytes value is logged and yields 0.
     ''' </summary>
-    Private Function h1(ByVal CurrentAccumWattSecs As Double, ByVal PrevAccumWattSecs As Double, ByVal Bytes As Integer) As Double
+    Private Function AccumulatorDelta(ByVal CurrentAccumWattSecs As Double, ByVal PrevAccumWattSecs As Double, ByVal Bytes As Integer) As Double
         Dim DB5 As Double = 1099511627775.0    ' 0xFF FF FF FF FF is the largest number this can save. When it reaches this, it rolls back over to 0
         Dim DW4 As Double = 4294967295.0       ' 0xFF FF FF FF
         Dim DU3 As Double = 16777215.0         ' 0xFF FF FF 
