@@ -646,15 +646,15 @@ Public Class frmMain
     End Sub
 
     Private Sub btnNewVersion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNewVersion.Click
-        Dim CurVer As String = GetCurrentVersion("zenleVik")(1)
+        Dim URL As String = GetCurrentVersion("zenleVik")(1)
         Dim target As Uri = Nothing
         ' Only http and https addresses are handed to Process.Start, which would otherwise open
         ' whatever the string names.
-        If Uri.TryCreate(CurVer, UriKind.Absolute, target) AndAlso _
+        If Uri.TryCreate(URL, UriKind.Absolute, target) AndAlso _
                 (target.Scheme = Uri.UriSchemeHttp OrElse target.Scheme = Uri.UriSchemeHttps) Then
             System.Diagnostics.Process.Start(target.AbsoluteUri)
         Else
-            tenLog("New version URL is not a web address: " & CurVer)
+            tenLog("New version URL is not a web address: " & URL)
         End If
     End Sub
 #End Region

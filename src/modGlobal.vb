@@ -136,8 +136,8 @@ Module modGlobal
     ''' Same layout and fallback as GetPacketFirst, read from LastPacketData.
     ''' </summary>
     Friend Function GetPacketLast() As FirstLast
-        Dim FirstString As String = My.Settings.LastPacketData
-        Dim StringArray() As String = FirstString.Split(",")
+        Dim LastString As String = My.Settings.LastPacketData
+        Dim StringArray() As String = LastString.Split(",")
 
         Dim ReturnValue As New FirstLast
         Dim FirstLastEntry As FirstLastEntry
