@@ -123,8 +123,7 @@ Public Class evnoRenDB
         conn.Open()
         sqlcmd = New SQLiteCommand("SELECT COUNT(*) FROM HourlyData", conn)
         ' RecordCount is read once here; InsertRow and Clear do not update it.
-        Dim count As Integer = sqlcmd.ExecuteScalar()
-        Me.RecordCount = count
+        Me.RecordCount = sqlcmd.ExecuteScalar()
         conn.Close()
 
     End Sub

@@ -162,7 +162,6 @@ Public Class frmMain
         Dim VerXmlFileURI As String = "http://updates.example/products/ProductVersions.xml"
         Dim xmldoc As New XmlDocument()
         Dim xmlnode As XmlNodeList
-        Dim CrtVersion, URL As String
         Dim results(1) As String
         results(0) = "0"
 
@@ -179,16 +178,14 @@ Public Class frmMain
         xmlnode = xmldoc.DocumentElement.SelectNodes("/Products/" & theProduct & "/CurrentVersion")
         If xmlnode.Count > 0 Then
             Dim node As XmlNode = xmlnode.Item(0)
-            CrtVersion = node.FirstChild.InnerText
-            results(0) = CrtVersion
+            results(0) = node.FirstChild.InnerText
         End If
 
         ' Get URL from ProductVersions.xml file
         xmlnode = xmldoc.DocumentElement.SelectNodes("/Products/" & theProduct & "/URL")
         If xmlnode.Count > 0 Then
             Dim node As XmlNode = xmlnode.Item(0)
-            URL = node.FirstChild.InnerText
-            results(1) = URL
+            results(1) = node.FirstChild.InnerText
         End If
 
         Return results
@@ -278,7 +275,6 @@ Public Class frmMain
         '== 1TB + 20 ws used in the accumulation.
         '=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-
         Dim LastPacketRecordDate, FirstPacketRecordDate As DateTime
-        Dim Divisor As Double = 0.001
         Dim ixGridDataRow As Integer
         Dim adr As Integer
         Dim Where As Integer
