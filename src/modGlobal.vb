@@ -266,10 +266,10 @@ Module modGlobal
                 Dim Index As Integer = (Channelnumber - UdpRecord.FirstChannel) * 4 + 7
                 Dim UdpChannel As New UdpChannel
                 UdpChannel.ChannelNumber = Channelnumber
-                UdpChannel.AccumWattSecs = CDbl(StringArray(Index + 0))
-                UdpChannel.WattSecsThisRecord = CDbl(StringArray(Index + 1))
-                UdpChannel.AccumPolarWattSecs = CDbl(StringArray(Index + 2))
-                UdpChannel.PolarWattSecsThisRecord = CDbl(StringArray(Index + 3))
+                UdpChannel.AccumWattSecs = CDbl(StringArray(Index + uAccumWatts))
+                UdpChannel.WattSecsThisRecord = CDbl(StringArray(Index + uWatts))
+                UdpChannel.AccumPolarWattSecs = CDbl(StringArray(Index + uAccumPolar))
+                UdpChannel.PolarWattSecsThisRecord = CDbl(StringArray(Index + uPolar))
                 UdpRecord.Channels.Add(UdpChannel)
             Next
 

@@ -1,7 +1,7 @@
 Imports System.Threading.Tasks
 
 ''' <summary>
-''' The version check, the debug log and the tray jobs of frmMain.
+''' The version check, the debug log and the tray of frmMain.
 ''' </summary>
 Public Class FormTests
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The packet jobs, through the queue that EnqueuePackets fills and CheckQueueForPackets empties.
+''' Packet handling, through the queue that EnqueuePackets fills and CheckQueueForPackets empties.
 ''' </summary>
 Public Class PacketTests
 
